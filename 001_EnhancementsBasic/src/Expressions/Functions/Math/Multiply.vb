@@ -1,0 +1,107 @@
+Namespace Expressions.Functions.Math
+	<Serializable()> _
+	<Diagnostics.DebuggerStepThroughAttribute()> _
+	Public NotInheritable Class Multiply
+		Inherits [Function]
+		
+		Private Shared __Signatures() As FunctionSignature = Nothing
+		Private Shared __SignatureIntegerInteger As FunctionSignature = Nothing
+		Private Shared __SignatureIntegerDecimal As FunctionSignature = Nothing
+		Private Shared __SignatureDecimalInteger As FunctionSignature = Nothing
+		Private Shared __SignatureDecimalDecimal As FunctionSignature = Nothing
+		
+		''' <summary>
+		''' Runs before the first instance so that __Signatures is filled for the base constructor.
+		''' </summary>
+		Shared Sub New()
+			Dim _signatures As New List(Of FunctionSignature)
+			Dim _parameters() As FunctionSignatureParameter
+			
+			_parameters = New FunctionSignatureParameter() { _
+				New FunctionSignatureParameter("FirstValue", GetType(Enhancements.Basic.Expressions.Values.Integer)), _
+				New FunctionSignatureParameter("SecondValue", GetType(Enhancements.Basic.Expressions.Values.Integer)) _
+			}
+			__SignatureIntegerInteger = New FunctionSignature(_parameters, New FunctionSignatureResult(GetType(Expressions.Values.Integer)))
+			_signatures.Add(__SignatureIntegerInteger)
+			
+			_parameters = New FunctionSignatureParameter() { _
+				New FunctionSignatureParameter("FirstValue", GetType(Enhancements.Basic.Expressions.Values.Integer)), _
+				New FunctionSignatureParameter("SecondValue", GetType(Enhancements.Basic.Expressions.Values.Decimal)) _
+			}
+			__SignatureIntegerDecimal = New FunctionSignature(_parameters, New FunctionSignatureResult(GetType(Expressions.Values.Decimal)))
+			_signatures.Add(__SignatureIntegerDecimal)
+			
+			_parameters = New FunctionSignatureParameter() { _
+				New FunctionSignatureParameter("FirstValue", GetType(Enhancements.Basic.Expressions.Values.Decimal)), _
+				New FunctionSignatureParameter("SecondValue", GetType(Enhancements.Basic.Expressions.Values.Integer)) _
+			}
+			__SignatureDecimalInteger = New FunctionSignature(_parameters, New FunctionSignatureResult(GetType(Expressions.Values.Decimal)))
+			_signatures.Add(__SignatureDecimalInteger)
+			
+			_parameters = New FunctionSignatureParameter() { _
+				New FunctionSignatureParameter("FirstValue", GetType(Enhancements.Basic.Expressions.Values.Decimal)), _
+				New FunctionSignatureParameter("SecondValue", GetType(Enhancements.Basic.Expressions.Values.Decimal)) _
+			}
+			__SignatureDecimalDecimal = New FunctionSignature(_parameters, New FunctionSignatureResult(GetType(Expressions.Values.Decimal)))
+			_signatures.Add(__SignatureDecimalDecimal)
+			
+			__Signatures = _signatures.ToArray
+		End Sub
+		
+		Public Sub New()
+			' Precedence 900 equals Divide's and sits above Add (800) and Modulus (850).
+			MyBase.New( _
+				"Multiply", _
+				__Signatures, _
+				New FunctionOperator(GetType(Enhancements.Basic.Expressions.Operators.Asterisk), 900) _
+			)
+		End Sub
+		
+		''' <summary>
+		''' Element 0 is the left factor and element 1 the right. An unknown signature returns
+		''' Nothing.
+		''' </summary>
+		Public Overrides Function Solve(ByVal _signature As FunctionSignature, ByVal _parametersValues As Object()) As Object
+			Dim _result As Object = Nothing
+			If _signature.Equals(__SignatureIntegerInteger) Then
+				_result = __SolveSignatureIntegerInteger( _parametersValues(0), _parametersValues(1))
+			ElseIf _signature.Equals(__SignatureIntegerDecimal) Then
+				_result = __SolveSignatureIntegerDecimal( _parametersValues(0), _parametersValues(1))
+			ElseIf _signature.Equals(__SignatureDecimalInteger) Then
+				_result = __SolveSignatureDecimalInteger( _parametersValues(0), _parametersValues(1))
+			ElseIf _signature.Equals(__SignatureDecimalDecimal) Then
+				_result = __SolveSignatureDecimalDecimal( _parametersValues(0), _parametersValues(1))
+			End If
+			Return _result
+		End Function
+		
+		Private Function __SolveSignatureIntegerInteger(ByVal _firstvalue As Object, ByVal _secondvalue As Object) As Long
+			Dim _valueCasted As Long = CType(_firstvalue, Long)
+			Dim _value2Casted As Long = CType(_secondvalue, Long)
+			' This is Long multiplication, so the product must fit in Long; two operands of 2^32
+			' each already exceed it.
+			__SolveSignatureIntegerInteger = _valueCasted * _value2Casted
+		End Function
+		
+		Private Function __SolveSignatureIntegerDecimal(ByVal _firstvalue As Object, ByVal _secondvalue As Object) As Decimal
+			Dim _valueCasted As Long = CType(_firstvalue, Long)
+			Dim _value2Casted As Decimal = CType(_secondvalue, Decimal)
+			' The Long converts to Decimal exactly. A product past Decimal's range throws
+			' OverflowException, and fractional digits beyond Decimal's scale are rounded.
+			__SolveSignatureIntegerDecimal = New Decimal(_valueCasted) * _value2Casted
+		End Function
+		
+		Private Function __SolveSignatureDecimalInteger(ByVal _firstvalue As Object, ByVal _secondvalue As Object) As Decimal
+			Dim _valueCasted As Decimal = CType(_firstvalue, Decimal)
+			Dim _value2Casted As Long = CType(_secondvalue, Long)
+			__SolveSignatureDecimalInteger = _valueCasted * New Decimal(_value2Casted)
+		End Function
+		
+		Private Function __SolveSignatureDecimalDecimal(ByVal _firstvalue As Object, ByVal _secondvalue As Object) As Decimal
+			Dim _valueCasted As Decimal = CType(_firstvalue, Decimal)
+			Dim _value2Casted As Decimal = CType(_secondvalue, Decimal)
+			__SolveSignatureDecimalDecimal = _valueCasted * _value2Casted
+		End Function
+
+	End Class
+End Namespace

@@ -1,0 +1,79 @@
+Imports Enhancements.Basic.Expressions.Values
+Imports Enhancements.Basic.Assert
+
+Namespace Expressions.Functions.TypeInference
+
+    ''' <summary>
+    ''' A TypeInference Function with Signatures that Try Parsing of Values of Decimal Type.
+    ''' </summary>
+    <Global.System.Serializable()>
+    <Global.System.Diagnostics.DebuggerStepThrough()>
+    Public NotInheritable Class IsDecimal
+        Inherits Global.Enhancements.Basic.Expressions.Function
+
+        Private Shared __Signatures As Global.Enhancements.Basic.Expressions.FunctionSignature() = Nothing
+
+        ''' <summary>
+        ''' Value : Boolean
+        ''' </summary>
+        Friend Shared ___SignatureString As Global.Enhancements.Basic.Expressions.FunctionSignature = Nothing
+        ''' <summary>
+        ''' Built once per type before first use: one String parameter and a Boolean result.
+        ''' </summary>
+        Shared Sub New()
+            Dim _signatures As New Global.System.Collections.Generic.List(Of Global.Enhancements.Basic.Expressions.FunctionSignature)()
+            Dim _signatureParameters As Global.Enhancements.Basic.Expressions.FunctionSignatureParameter()
+            _signatureParameters = {New Global.Enhancements.Basic.Expressions.FunctionSignatureParameter("Value", GetType(Global.Enhancements.Basic.Expressions.Values.[String]))}
+            ___SignatureString = New Global.Enhancements.Basic.Expressions.FunctionSignature(_signatureParameters, New Global.Enhancements.Basic.Expressions.FunctionSignatureResult(GetType(Global.Enhancements.Basic.Expressions.Values.[Boolean])))
+            _signatures.Add(___SignatureString)
+            __Signatures = _signatures.ToArray()
+        End Sub
+
+        ''' <summary>
+        ''' Creates a new TypeInference Function with Signatures that Try Parsing of Values of Decimal Type.
+        ''' </summary>
+        Public Sub New()
+            MyBase.New("IsDecimal", __Signatures, Nothing)
+        End Sub
+
+        ''' <summary>
+        ''' Solves a given Signature with a Try Parsing of a Value of Decimal Type.
+        ''' </summary>
+        ''' <returns>The resulting Value.</returns>
+        Public Overrides Function Solve(ByVal _signature As Global.Enhancements.Basic.Expressions.FunctionSignature, ByVal _parametersValues As Object()) As Object
+            Dim _returnValue As Object = Nothing
+            ' ___SignatureString is Friend, so other code in this assembly can name this
+            ' signature. Any other signature leaves the result Nothing.
+            If _signature.Equals(___SignatureString) Then
+                _returnValue = Me.__SolveSignatureString(_parametersValues(0))
+            End If
+            Return _returnValue
+        End Function
+
+        ''' <summary>
+        ''' True only when the whole Value, apart from one leading minus, parses as a Decimal.
+        ''' </summary>
+        Private Function __SolveSignatureString(ByVal _value As Object) As Boolean
+            Dim _valueCasted As String = CStr(_value)
+            ' One leading minus is dropped before parsing, so "-12" is tested as "12". Only one is
+            ' removed: "--12" keeps a minus and passes or fails on the parser alone.
+            If ___Texts.StartsWith(_valueCasted, "-") Then
+                _valueCasted = _valueCasted.Remove(0, 1)
+            End If
+            Dim __tryParseResult As Global.Enhancements.Basic.Expressions.Values.[Decimal] = Nothing
+            Dim _tryParseReturnValue As Boolean = Global.Enhancements.Basic.Expressions.Values.[Decimal].TryParse(_valueCasted, 0, __tryParseResult)
+            Dim _result As Boolean = Nothing
+            ' When parsing fails, __tryParseResult is never read, so it may stay Nothing.
+            If IsTrue(_tryParseReturnValue, "_tryParseReturnValue", False) Then
+                ' The check compares against the stripped text: for "-12", now of length 2, an
+                ' ExpressionPart of length 2 gives True.
+                _result = IsInRange(__tryParseResult.ExpressionPart.Length, "_tryParseResult.ExpressionPart.Length", _valueCasted.Length, _valueCasted.Length, False)
+            Else
+                _result = False
+            End If
+            Return _result
+        End Function
+
+    End Class
+
+End Namespace

@@ -1,0 +1,31 @@
+Imports System
+
+''' <summary>
+''' Assertion exception carrying only the checked object's name, raised only through ___Throw.
+''' </summary>
+<Serializable()> _
+<Diagnostics.DebuggerStepThrough()> _
+Public NotInheritable Class IsDisposedException
+    Inherits AssertException
+
+#Region " Constructors "
+
+      #Region " Singleton "
+
+      Private Sub New(ByVal _objectName As String)
+         MyBase.New(_objectName)
+      End Sub
+
+      #End Region
+      #Region " Throw "
+
+      Friend Shared Sub ___Throw(ByVal _objectName As String)
+         Dim _returnValue As New IsDisposedException(_objectName)
+         Throw _returnValue
+      End Sub
+
+      #End Region
+
+#End Region
+
+End Class

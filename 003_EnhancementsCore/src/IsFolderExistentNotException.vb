@@ -1,0 +1,42 @@
+''' <summary>
+''' Represents errors that occur when a folder does exist.
+''' Use this class only in conjunction with the 'Enhancements.Core.Assert' class.
+''' </summary>
+<System.Diagnostics.DebuggerStepThrough()> _
+Public NotInheritable Class IsFolderExistentNotException
+	Inherits AssertException
+
+#Region "        Constructors"
+	''' <summary>
+	''' Initializes a new instance.
+	''' Use this constructor only in conjunction with the 'Enhancements.Core.Assert' class.
+	''' </summary>
+	''' <param name="_objectName">Name of the object instance that cause the error.</param>
+	''' <param name="_object">Value of the ObjectName parameter.</param>
+	Friend Sub New(ByVal _objectName As String, ByVal _object As String)
+		' The folder path is stored exactly as passed. Nothing is trimmed or normalised, and
+		' Nothing stays Nothing.
+		MyBase.New(_objectName)
+		Me.Object = _object
+	End Sub
+#End Region
+
+#Region "        Properties"
+	''' <summary>
+	''' Gets the value of the ObjectName parameter.
+	''' </summary>
+	''' <returns>ObjectName parameter.</returns>
+	Public Property [Object]() As String
+		Private Set(ByVal value As String)
+			' The setter is Private, so only the constructor assigns and the reported path
+			' cannot change later.
+			__Object = value
+		End Set
+		Get
+			Return __Object
+		End Get
+	End Property
+	Private __Object As String = Nothing
+#End Region
+
+End Class
