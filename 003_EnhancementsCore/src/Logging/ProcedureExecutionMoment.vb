@@ -24,6 +24,18 @@ Namespace Logging
 		Executing
 
 		'4
+		''' <summary>The procesure is being entered, before its arguments are checked.</summary>
+		Enter
+
+		'5
+		''' <summary>The arguments were checked and the body of the procesure is about to run.</summary>
+		BeforeBody
+
+		'6
+		''' <summary>The procesure is being exited.</summary>
+		[Exit]
+
+		'7
 	End Enum
 
 End Namespace

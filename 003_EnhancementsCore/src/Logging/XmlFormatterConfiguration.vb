@@ -39,7 +39,7 @@ Namespace Logging
 				Return __Encoding
 			End Get
 			Set(ByVal _value As System.Text.Encoding)
-				Assert.IsNullNot( "Encoding._value", _value, True )
+				___Assert.___IsNullNot( "Encoding._value", _value, True )
 				__Encoding = _value
 			End Set
 		End Property
@@ -64,7 +64,7 @@ Namespace Logging
 			Set(ByVal _value As Integer)
 				' The value is checked against the range 0 to Int32.MaxValue, so negative lengths
 				' are not meant to be stored.
-				Assert.IsInRange( "IndentationLength._value", _value, 0, Int32.MaxValue, True )
+				___Assert.___IsInRange( "IndentationLength._value", _value, 0, Int32.MaxValue, True )
 				__IndentationLength = _value
 			End Set
 		End Property
@@ -78,7 +78,7 @@ Namespace Logging
 			Set(ByVal _value As Char)
 				' The value goes through a Unicode white-space check before it is used as the
 				' indentation character.
-				Assert.IsUnicodeWhiteSpace( "IndentationCharacter._value", _value, True )
+				___Assert.___IsUnicodeWhiteSpace( "IndentationCharacter._value", _value, True )
 				__IndentationCharacter = _value
 			End Set
 		End Property
