@@ -12,7 +12,7 @@ Public NotInheritable Class IsListWithUniqueValuesException
 
     ' This stores the caller's reference, not a copy, so later edits to the list show through
     ' Object.
-    Object = _object
+    Me.Object = _object
 
   End Sub
 

@@ -11,7 +11,7 @@ Public NotInheritable Class IsListWithUniqueValuesNotException
     MyBase.New(_objectName)
 
     ' This is the caller's reference, so changes made to the list afterwards are visible here.
-    Object = _object
+    Me.Object = _object
 
   End Sub
 

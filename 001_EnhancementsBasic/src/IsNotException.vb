@@ -13,7 +13,7 @@ Public NotInheritable Class IsNotException
                   ByVal _object2 As Object)
     MyBase.New(_objectName)
 
-    Object = _object
+    Me.Object = _object
     Object2Name = _object2Name
     Object2 = _object2
 

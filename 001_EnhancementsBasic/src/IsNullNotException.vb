@@ -10,7 +10,7 @@ Public NotInheritable Class IsNullNotException
                   ByVal _object As Object)
     MyBase.New(_objectName)
 
-    Object = _object
+    Me.Object = _object
 
   End Sub
 

@@ -14,7 +14,7 @@ Public NotInheritable Class IsOfTypeNotException
                   ByVal _objectType As System.Type)
     MyBase.New(_objectName)
 
-    Object = _object
+    Me.Object = _object
     ObjectType = _objectType
 
   End Sub
@@ -29,7 +29,7 @@ Public NotInheritable Class IsOfTypeNotException
                   ByVal _objectTypeArray As System.Type())
     MyBase.New(_objectName)
 
-    Object = _object
+    Me.Object = _object
     ObjectTypeArray = _objectTypeArray
 
   End Sub

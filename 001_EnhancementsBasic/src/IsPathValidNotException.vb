@@ -10,7 +10,7 @@ Public NotInheritable Class IsPathValidNotException
                   ByVal _object As String)
     MyBase.New(_objectName)
 
-    Object = _object
+    Me.Object = _object
 
   End Sub
 

@@ -10,7 +10,7 @@ Public NotInheritable Class IsSealedNotException
                   ByVal _object As System.Type)
     MyBase.New(_objectName)
 
-    Object = _object
+    Me.Object = _object
 
   End Sub
 

@@ -10,7 +10,7 @@ Public NotInheritable Class IsUnicodeSymbolNotException
                   ByVal _object As Char)
     MyBase.New(_objectName)
 
-    Object = _object
+    Me.Object = _object
 
   End Sub
 

@@ -13,7 +13,7 @@ Public NotInheritable Class IsWellNestedException
                   ByVal _objectLevelSuffix As String)
     MyBase.New(_objectName)
 
-    Object = _object
+    Me.Object = _object
     ObjectLevelPrefix = _objectLevelPrefix
     ObjectLevelSuffix = _objectLevelSuffix
 

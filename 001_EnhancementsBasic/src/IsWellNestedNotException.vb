@@ -12,7 +12,7 @@ Public NotInheritable Class IsWellNestedNotException
                   ByVal _objectLevelSuffix As String)
     MyBase.New(_objectName)
 
-    Object = _object
+    Me.Object = _object
     ObjectLevelPrefix = _objectLevelPrefix
     ObjectLevelSuffix = _objectLevelSuffix
 

@@ -10,7 +10,7 @@ Public NotInheritable Class IsXmlWellFormedNotException
                   ByVal _object As Byte())
     MyBase.New(_objectName)
 
-    Object = _object
+    Me.Object = _object
 
   End Sub
 

@@ -17,7 +17,7 @@ Class Application
       True, _
       True, _
       True, _
-      {} _
+      {New NewFunction()} _
     )
     UsedExpressionCollection.Initialize()
   End Sub

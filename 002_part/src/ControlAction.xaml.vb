@@ -199,7 +199,7 @@ Partial Public Class ControlAction
     __ClearCurrentExpressionArea()
 
     'compile expression
-    Dim compilationResult As Expression = Nothing
+    Dim compilationResult As Enhancements.Basic.Expressions.Expression = Nothing
     Dim solutionResultException As Exception
     Dim solutionResultValue As Object = Nothing
     solutionResultException = Nothing
@@ -258,7 +258,7 @@ Partial Public Class ControlAction
     __AddUsedExpressionButton(UsedExpressionCollection.Item(UsedExpressionCollection.Count - 1))
     End Sub
 
-  Private Function __DetermineExecution(_expression As Expression) As String
+  Private Function __DetermineExecution(_expression As Enhancements.Basic.Expressions.Expression) As String
     Return __DetermineExecutionPart(_expression.RootToken)
   End Function
 

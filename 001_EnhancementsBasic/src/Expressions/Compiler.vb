@@ -574,7 +574,7 @@ Public NotInheritable Class Compiler
         ' CompilerExpressionVariablesTypesRequestAbortedException.
         Try
           _compiler.___OnExpressionVariablesTypesRequest(_compiler, _eventArguments)
-        Catch _e As Exception
+        Catch _e As System.Exception
           CompilerExpressionVariablesTypesRequestAbortedException.___Throw(_e)
         End Try
 
@@ -589,7 +589,7 @@ Public NotInheritable Class Compiler
                 ' token and that type.
                 Try
                   _tokenVariable.Type = _eventArgumentVariable.Type
-                Catch _e As Exception
+                Catch _e As System.Exception
                   CompilerExpressionVariableTypeIsValidNotException.___Throw(_expression, _tokenVariable, _eventArgumentVariable.Type, _e)
                 End Try
               End If
@@ -952,7 +952,7 @@ Public NotInheritable Class Compiler
       ' rethrown as CompilerFunctionsAreValidNotException.
       Try
         __FunctionsAnalysis.AssertAreValid(Me, _value)
-      Catch _e As Exception
+      Catch _e As System.Exception
         CompilerFunctionsAreValidNotException.___Throw(_value, _e)
       End Try
 

@@ -196,7 +196,7 @@ Public NotInheritable Class Expression
             ' An already wrapped failure from a nested call is rethrown unchanged, so it keeps the
             ' innermost call and its arguments instead of being wrapped again by each outer call.
             Throw
-        Catch ex As Exception
+        Catch ex As System.Exception
             ' Any other error, such as ArgumentOutOfRangeException from a conversion, is wrapped
             ' together with the expression, the call and its evaluated arguments.
             ExpressionFunctionCallSolvingException.___Throw(Me, _functionCall, _values.ToArray(), ex)

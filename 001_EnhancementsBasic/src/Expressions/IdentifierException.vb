@@ -6,7 +6,7 @@ Namespace Expressions
     <Global.System.Serializable()>
     <Global.System.Diagnostics.DebuggerStepThrough()>
     Public MustInherit Class IdentifierException
-        Inherits Global.Enhancements.Basic.Exception
+        Inherits Global.Enhancements.Basic.Expressions.Exception
 
         ''' <summary>
         ''' Friend, so only types in this assembly can derive from this base.

@@ -5,6 +5,7 @@ Namespace Primitives
   Public Module [Byte]
 
 
+    <System.Runtime.CompilerServices.Extension()> _
     Public Function ToHexadecimalString(ByVal _value As System.Byte) As String
       Assert.IsInRange(_value, "_value", System.Byte.MinValue, System.Byte.MaxValue, True)
 

@@ -87,7 +87,7 @@ Namespace Primitives
                     _result = CType(_value.DayOfWeek, Integer)
                 Case DateTimeFormatWeekdayStartingDay.Monday
                     If (_value.DayOfWeek = DayOfWeek.Sunday) Then
-                        _result = 0
+                        _result = 6
                     Else
                         _result = CType(_value.DayOfWeek, Integer) - 1
                     End If

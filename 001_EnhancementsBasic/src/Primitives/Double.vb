@@ -23,12 +23,12 @@ Public Module [Double]
 
             'Parts
             _part01 = CType(Math.Floor(Math.Abs(_value)), Long)
-            _part02 = 0
-            If (_value >= 0) Then
-                _part02 = CType(_value - _part01, Long)
-            Else
-                _part02 = CType(Math.Abs(_value + _part01), Long)
-            End If
+            ' The digits of the fraction are read as a whole number: 3.25 gives 25, -3.7 gives 7.
+            Dim _fraction As System.Decimal = CType(Math.Abs(_value), System.Decimal) - _part01
+            Do While _fraction <> System.Decimal.Truncate(_fraction)
+                _fraction *= 10
+            Loop
+            _part02 = CType(_fraction, Long)
 
             'Sign
             Dim _part03 As String = String.Empty

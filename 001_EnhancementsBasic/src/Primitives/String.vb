@@ -327,6 +327,7 @@ Public Module [String]
     ''' <param name="_includeGroupPrefixAndSuffix">Include the prefix and 
     ''' the suffix, when returning the splits.</param>
     ''' <return>An array of strings.</return>
+    <System.Runtime.CompilerServices.Extension()> _
     Public Function SplitGroups(ByVal _value As String, ByVal _groupPrefix As Char, ByVal _groupSuffix As Char, ByVal _includeGroupPrefixAndSuffix As Boolean) As String()
         'Assert arguments
         Assert.IsNullNot(_value, "_value", True)

@@ -39,7 +39,7 @@ Public MustInherit Class [Function]
 				_names.Add(Values.Boolean.FalseValueRepresentation)
 				_names.AddRange(Operators.Operator.___OperatorsSortedGet().Keys.ToArray())
 				___Identifiers.AssertAreRepeatedNot(_names.ToArray(), True)
-			Catch ex As Exception
+			Catch ex As System.Exception
 				' Any failed check is rethrown wrapped with the rejected name. This includes
 				' failures from the identifier validation.
 				FunctionNameIsValidNotException.___Throw(_value, ex)
@@ -67,7 +67,7 @@ Public MustInherit Class [Function]
 						"_value(_counter1).Equals(_value(_counter2))", True)
 					Next
 				Next
-			Catch ex As Exception
+			Catch ex As System.Exception
 				FunctionSignaturesAreValidNotException.___Throw(value, ex)				
 			End Try
 			Me.__Signatures = value
@@ -96,7 +96,7 @@ Public MustInherit Class [Function]
 					Next
 				End If
 				
-			Catch ex As Exception
+			Catch ex As System.Exception
 				FunctionOperatorIsValidNotException.___Throw(_value, ex)
 				
 			End Try

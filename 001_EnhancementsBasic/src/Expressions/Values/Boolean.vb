@@ -147,7 +147,7 @@ Public NotInheritable Class [Boolean]
 
     Public Overrides Function ToRepresentation() As String
         ' The stored value is converted with CBool before it is turned into text.
-        Dim ret As String = __ToRepresentation(CBool(Me.UncheckedValue))
+        Dim ret As String = __ToRepresentation(CBool(Me.Value))
         Return ret
     End Function
 

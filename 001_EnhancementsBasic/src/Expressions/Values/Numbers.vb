@@ -468,7 +468,7 @@ Namespace Expressions.Values
 
 		Private Shared Function __ToRepresentation(ByVal _value As Decimal) As String
 
-			Return ___Texts.ToUpper(_value)
+			Return ___Texts.ToUpper(_value) & TypeSpecifierRepresentation
 
 		End Function
 

@@ -231,8 +231,8 @@ Namespace Expressions.Values
         ''' </summary>
         Public Overrides Function ToRepresentation() As String
             Dim _returnValue As String = Nothing
-            ' Val was set from a System.String in __Parse, so this cast holds.
-            _returnValue = __ToRepresentation(CType(Val, String))
+            ' Value was set from a System.String in __Parse, so this cast holds.
+            _returnValue = __ToRepresentation(CType(Me.Value, String))
             Return _returnValue
         End Function
 

@@ -3,7 +3,7 @@ Namespace Expressions.Values
 
     ''' <summary>
     ''' The base class for literal tokens. It pairs the span in the expression with the parsed value
-    ''' in Val.
+    ''' in Value.
     ''' </summary>
     <Serializable()>
     <System.Diagnostics.DebuggerStepThrough()>
@@ -17,7 +17,7 @@ Namespace Expressions.Values
 
             MyBase.New(_expression, _expressionBeginIndex, _expressionEndIndex)
 
-            Val = _value
+            Me.Value = _value
 
         End Sub
 
@@ -26,13 +26,13 @@ Namespace Expressions.Values
 #Region "PROPERTIES"
 
         Private __value As Object = Nothing
-        Public Property Val() As Object
+        Public Property Value() As Object
             Get
                 Return __value
             End Get
             Private Set(ByVal _value As Object)
 
-                ' Val may never be Nothing, so constructing any Value with a Nothing value fails
+                ' Value may never be Nothing, so constructing any Value with a Nothing value fails
                 ' here.
                 Assert.IsNullNot(_value, "Value._value", True)
                 __value = _value

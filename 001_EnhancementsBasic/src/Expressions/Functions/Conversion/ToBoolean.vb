@@ -74,7 +74,7 @@ Public NotInheritable Class ToBoolean
             Dim _valueParsed As Values.Boolean = Nothing
             ' The TryParse success flag is ignored, so this step relies on IsBoolean accepting
             ' only text this parser also accepts.
-            Expressions.Values.Boolean.TryParse(_valueFormatted, , _valueParsed)
+            Expressions.Values.Boolean.TryParse(_valueFormatted, 0, _valueParsed)
             result = CBool(_valueParsed.Value)
 
         Else

@@ -74,7 +74,7 @@ Public NotInheritable Class ToDateTime
             Dim _valueParsed As Values.DateTime = Nothing
             ' The TryParse success flag is ignored, so this step relies on IsDateTime accepting
             ' only text this parser also accepts.
-            Expressions.Values.DateTime.TryParse(_valueFormatted, , _valueParsed)
+            Expressions.Values.DateTime.TryParse(_valueFormatted, 0, _valueParsed)
             result = CDate(_valueParsed.Value)
 
         Else

@@ -102,7 +102,7 @@ Public NotInheritable Class ToDecimal
             Dim _valueParsed As Values.Decimal = Nothing
             ' The TryParse success flag is ignored, so this step relies on IsDecimal accepting
             ' only text this parser also accepts.
-            Expressions.Values.Decimal.TryParse(_valueFormatted, , _valueParsed)
+            Expressions.Values.Decimal.TryParse(_valueFormatted, 0, _valueParsed)
             result = CDec(_valueParsed.Value)
 
         Else

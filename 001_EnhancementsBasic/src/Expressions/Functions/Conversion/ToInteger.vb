@@ -75,7 +75,7 @@ Public NotInheritable Class ToInteger
         Dim _valueFormatted As Decimal = CType(_value, Decimal)
 
         'Convert
-        result = Convert.ToInt64(Math.Floor(_valueFormatted), Globalization.CultureInfo.InvariantCulture)
+        result = Convert.ToInt64(System.Math.Floor(_valueFormatted), Globalization.CultureInfo.InvariantCulture)
 
         'Return 
         Return result
@@ -102,7 +102,7 @@ Public NotInheritable Class ToInteger
             Dim _valueParsed As Values.Integer = Nothing
             ' The TryParse success flag is ignored, so this step relies on IsInteger accepting
             ' only text this parser also accepts.
-            Expressions.Values.Integer.TryParse(_valueFormatted, , _valueParsed)
+            Expressions.Values.Integer.TryParse(_valueFormatted, 0, _valueParsed)
             result = CLng(_valueParsed.Value)
 
         Else

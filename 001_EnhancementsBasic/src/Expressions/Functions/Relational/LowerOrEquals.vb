@@ -10,7 +10,7 @@ Namespace Expressions.Functions.Relational
     <Serializable(),
      System.Diagnostics.DebuggerStepThrough()>
     Public NotInheritable Class LowerOrEquals
-        Inherits Enhancements.Basic.Expressions.Function
+        Inherits Enhancements.Basic.Expressions.Functions.Function
 
         ''' <summary>
         ''' Every parameter combination this function accepts. The shared constructor fills it once,

@@ -10,7 +10,7 @@ Namespace Expressions.Functions.Strings
     <Serializable(),
      System.Diagnostics.DebuggerStepThrough()>
     Public NotInheritable Class LastIndexOf
-        Inherits Enhancements.Basic.Expressions.Function
+        Inherits Enhancements.Basic.Expressions.Functions.Function
 
         ''' <summary>
         ''' Holds the single accepted signature, built once by the shared constructor.

@@ -9,23 +9,23 @@ Namespace Expressions.Functions.Strings
     <Global.System.Serializable()>
     <Global.System.Diagnostics.DebuggerStepThrough()>
     Public NotInheritable Class PadRight
-        Inherits Global.Enhancements.Basic.Expressions.Function
+        Inherits Global.Enhancements.Basic.Expressions.Functions.Function
 
-        Private Shared __Signatures As Global.Enhancements.Basic.Expressions.FunctionSignature() = Nothing
+        Private Shared __Signatures As Global.Enhancements.Basic.Expressions.Functions.FunctionSignature() = Nothing
 
         ''' <summary>
         ''' Value, ValueToInsert, TotalWidth : String
         ''' </summary>
-        Private Shared __SignatureStringStringInteger As Global.Enhancements.Basic.Expressions.FunctionSignature = Nothing
+        Private Shared __SignatureStringStringInteger As Global.Enhancements.Basic.Expressions.Functions.FunctionSignature = Nothing
         ''' <summary>
         ''' Runs once per type before first use, so every instance shares the same signature objects
         ''' that Solve compares against.
         ''' </summary>
         Shared Sub New()
-            Dim _signatures As New Global.System.Collections.Generic.List(Of Global.Enhancements.Basic.Expressions.FunctionSignature)()
-            Dim _signatureParameters As Global.Enhancements.Basic.Expressions.FunctionSignatureParameter()
-            _signatureParameters = {New Global.Enhancements.Basic.Expressions.FunctionSignatureParameter("Value", GetType(Global.Enhancements.Basic.Expressions.Values.[String])), New Global.Enhancements.Basic.Expressions.FunctionSignatureParameter("ValueToInsert", GetType(Global.Enhancements.Basic.Expressions.Values.[String])), New Global.Enhancements.Basic.Expressions.FunctionSignatureParameter("TotalWidth", GetType(Global.Enhancements.Basic.Expressions.Values.[Integer]))}
-            __SignatureStringStringInteger = New Global.Enhancements.Basic.Expressions.FunctionSignature(_signatureParameters, New Global.Enhancements.Basic.Expressions.FunctionSignatureResult(GetType(Global.Enhancements.Basic.Expressions.Values.[String])))
+            Dim _signatures As New Global.System.Collections.Generic.List(Of Global.Enhancements.Basic.Expressions.Functions.FunctionSignature)()
+            Dim _signatureParameters As Global.Enhancements.Basic.Expressions.Functions.FunctionSignatureParameter()
+            _signatureParameters = {New Global.Enhancements.Basic.Expressions.Functions.FunctionSignatureParameter("Value", GetType(Global.Enhancements.Basic.Expressions.Values.[String])), New Global.Enhancements.Basic.Expressions.Functions.FunctionSignatureParameter("ValueToInsert", GetType(Global.Enhancements.Basic.Expressions.Values.[String])), New Global.Enhancements.Basic.Expressions.Functions.FunctionSignatureParameter("TotalWidth", GetType(Global.Enhancements.Basic.Expressions.Values.[Integer]))}
+            __SignatureStringStringInteger = New Global.Enhancements.Basic.Expressions.Functions.FunctionSignature(_signatureParameters, New Global.Enhancements.Basic.Expressions.Functions.FunctionSignatureResult(GetType(Global.Enhancements.Basic.Expressions.Values.[String])))
             _signatures.Add(__SignatureStringStringInteger)
             __Signatures = _signatures.ToArray()
         End Sub
@@ -41,7 +41,7 @@ Namespace Expressions.Functions.Strings
         ''' Solves a given Signature with a Right Filled String.
         ''' </summary>
         ''' <returns>The resulting Value.</returns>
-        Public Overrides Function Solve(ByVal _signature As Global.Enhancements.Basic.Expressions.FunctionSignature, ByVal _parametersValues As Object()) As Object
+        Public Overrides Function Solve(ByVal _signature As Global.Enhancements.Basic.Expressions.Functions.FunctionSignature, ByVal _parametersValues As Object()) As Object
             Dim _returnValue As Object = Nothing
             ' Matching is by Equals against the stored signature; any other signature leaves the
             ' result Nothing.

@@ -9,24 +9,24 @@ Namespace Expressions.Functions.Strings
     <Global.System.Serializable()>
     <Global.System.Diagnostics.DebuggerStepThrough()>
     Public NotInheritable Class StartsWith
-        Inherits Global.Enhancements.Basic.Expressions.Function
+        Inherits Global.Enhancements.Basic.Expressions.Functions.Function
 
-        Private Shared __Signatures As Global.Enhancements.Basic.Expressions.FunctionSignature() = Nothing
+        Private Shared __Signatures As Global.Enhancements.Basic.Expressions.Functions.FunctionSignature() = Nothing
 
         ''' <summary>
         ''' Value, ValueToSearch : Boolean
         ''' </summary>
-        Private Shared __SignatureStringString As Global.Enhancements.Basic.Expressions.FunctionSignature = Nothing
+        Private Shared __SignatureStringString As Global.Enhancements.Basic.Expressions.Functions.FunctionSignature = Nothing
         ''' <summary>
         ''' Runs once per type, so all instances share the signature objects that Solve matches by
         ''' Equals.
         ''' </summary>
         Shared Sub New()
-            Dim _signatures As New Global.System.Collections.Generic.List(Of Global.Enhancements.Basic.Expressions.FunctionSignature)()
-            Dim _signatureParameters As Global.Enhancements.Basic.Expressions.FunctionSignatureParameter()
-            _signatureParameters = {New Global.Enhancements.Basic.Expressions.FunctionSignatureParameter("Value", GetType(Global.Enhancements.Basic.Expressions.Values.[String])), New Global.Enhancements.Basic.Expressions.FunctionSignatureParameter("ValueToSearch", GetType(Global.Enhancements.Basic.Expressions.Values.[String]))}
+            Dim _signatures As New Global.System.Collections.Generic.List(Of Global.Enhancements.Basic.Expressions.Functions.FunctionSignature)()
+            Dim _signatureParameters As Global.Enhancements.Basic.Expressions.Functions.FunctionSignatureParameter()
+            _signatureParameters = {New Global.Enhancements.Basic.Expressions.Functions.FunctionSignatureParameter("Value", GetType(Global.Enhancements.Basic.Expressions.Values.[String])), New Global.Enhancements.Basic.Expressions.Functions.FunctionSignatureParameter("ValueToSearch", GetType(Global.Enhancements.Basic.Expressions.Values.[String]))}
             ' The result type is Boolean even though both parameters are Strings.
-            __SignatureStringString = New Global.Enhancements.Basic.Expressions.FunctionSignature(_signatureParameters, New Global.Enhancements.Basic.Expressions.FunctionSignatureResult(GetType(Global.Enhancements.Basic.Expressions.Values.[Boolean])))
+            __SignatureStringString = New Global.Enhancements.Basic.Expressions.Functions.FunctionSignature(_signatureParameters, New Global.Enhancements.Basic.Expressions.Functions.FunctionSignatureResult(GetType(Global.Enhancements.Basic.Expressions.Values.[Boolean])))
             _signatures.Add(__SignatureStringString)
             __Signatures = _signatures.ToArray()
         End Sub
@@ -42,7 +42,7 @@ Namespace Expressions.Functions.Strings
         ''' Solves a given Signature with a Check if a String starts with the given characters.
         ''' </summary>
         ''' <returns>The resulting Value.</returns>
-        Public Overrides Function Solve(ByVal _signature As Global.Enhancements.Basic.Expressions.FunctionSignature, ByVal _parametersValues As Object()) As Object
+        Public Overrides Function Solve(ByVal _signature As Global.Enhancements.Basic.Expressions.Functions.FunctionSignature, ByVal _parametersValues As Object()) As Object
             Dim _returnValue As Object = Nothing
             ' Any signature other than the stored one leaves the result Nothing.
             If _signature.Equals(__SignatureStringString) Then

@@ -9,31 +9,31 @@ Namespace Expressions.Functions.Strings
     <Global.System.Serializable()>
     <Global.System.Diagnostics.DebuggerStepThrough()>
     Public NotInheritable Class Substring
-        Inherits Global.Enhancements.Basic.Expressions.Function
+        Inherits Global.Enhancements.Basic.Expressions.Functions.Function
 
-        Private Shared __Signatures As Global.Enhancements.Basic.Expressions.FunctionSignature() = Nothing
+        Private Shared __Signatures As Global.Enhancements.Basic.Expressions.Functions.FunctionSignature() = Nothing
 
         ''' <summary>
         ''' Value, Start : String
         ''' </summary>
-        Private Shared __SignatureStringInteger As Global.Enhancements.Basic.Expressions.FunctionSignature = Nothing
+        Private Shared __SignatureStringInteger As Global.Enhancements.Basic.Expressions.Functions.FunctionSignature = Nothing
 
         ''' <summary>
         ''' Value, Start, End : String
         ''' </summary>
-        Private Shared __SignatureStringIntegerInteger As Global.Enhancements.Basic.Expressions.FunctionSignature = Nothing
+        Private Shared __SignatureStringIntegerInteger As Global.Enhancements.Basic.Expressions.Functions.FunctionSignature = Nothing
         ''' <summary>
         ''' Two overloads share the name: Value with Start only, and Value with Start and End. Both
         ''' are built once per type.
         ''' </summary>
         Shared Sub New()
-            Dim _signatures As New Global.System.Collections.Generic.List(Of Global.Enhancements.Basic.Expressions.FunctionSignature)()
-            Dim _signatureParameters As Global.Enhancements.Basic.Expressions.FunctionSignatureParameter()
-            _signatureParameters = {New Global.Enhancements.Basic.Expressions.FunctionSignatureParameter("Value", GetType(Global.Enhancements.Basic.Expressions.Values.[String])), New Global.Enhancements.Basic.Expressions.FunctionSignatureParameter("Start", GetType(Global.Enhancements.Basic.Expressions.Values.[Integer]))}
-            __SignatureStringInteger = New Global.Enhancements.Basic.Expressions.FunctionSignature(_signatureParameters, New Global.Enhancements.Basic.Expressions.FunctionSignatureResult(GetType(Global.Enhancements.Basic.Expressions.Values.[String])))
+            Dim _signatures As New Global.System.Collections.Generic.List(Of Global.Enhancements.Basic.Expressions.Functions.FunctionSignature)()
+            Dim _signatureParameters As Global.Enhancements.Basic.Expressions.Functions.FunctionSignatureParameter()
+            _signatureParameters = {New Global.Enhancements.Basic.Expressions.Functions.FunctionSignatureParameter("Value", GetType(Global.Enhancements.Basic.Expressions.Values.[String])), New Global.Enhancements.Basic.Expressions.Functions.FunctionSignatureParameter("Start", GetType(Global.Enhancements.Basic.Expressions.Values.[Integer]))}
+            __SignatureStringInteger = New Global.Enhancements.Basic.Expressions.Functions.FunctionSignature(_signatureParameters, New Global.Enhancements.Basic.Expressions.Functions.FunctionSignatureResult(GetType(Global.Enhancements.Basic.Expressions.Values.[String])))
             _signatures.Add(__SignatureStringInteger)
-            _signatureParameters = {New Global.Enhancements.Basic.Expressions.FunctionSignatureParameter("Value", GetType(Global.Enhancements.Basic.Expressions.Values.[String])), New Global.Enhancements.Basic.Expressions.FunctionSignatureParameter("Start", GetType(Global.Enhancements.Basic.Expressions.Values.[Integer])), New Global.Enhancements.Basic.Expressions.FunctionSignatureParameter("End", GetType(Global.Enhancements.Basic.Expressions.Values.[Integer]))}
-            __SignatureStringIntegerInteger = New Global.Enhancements.Basic.Expressions.FunctionSignature(_signatureParameters, New Global.Enhancements.Basic.Expressions.FunctionSignatureResult(GetType(Global.Enhancements.Basic.Expressions.Values.[String])))
+            _signatureParameters = {New Global.Enhancements.Basic.Expressions.Functions.FunctionSignatureParameter("Value", GetType(Global.Enhancements.Basic.Expressions.Values.[String])), New Global.Enhancements.Basic.Expressions.Functions.FunctionSignatureParameter("Start", GetType(Global.Enhancements.Basic.Expressions.Values.[Integer])), New Global.Enhancements.Basic.Expressions.Functions.FunctionSignatureParameter("End", GetType(Global.Enhancements.Basic.Expressions.Values.[Integer]))}
+            __SignatureStringIntegerInteger = New Global.Enhancements.Basic.Expressions.Functions.FunctionSignature(_signatureParameters, New Global.Enhancements.Basic.Expressions.Functions.FunctionSignatureResult(GetType(Global.Enhancements.Basic.Expressions.Values.[String])))
             _signatures.Add(__SignatureStringIntegerInteger)
             __Signatures = _signatures.ToArray()
         End Sub
@@ -49,7 +49,7 @@ Namespace Expressions.Functions.Strings
         ''' Solves a given Signature with a Substring.
         ''' </summary>
         ''' <returns>The resulting Value.</returns>
-        Public Overrides Function Solve(ByVal _signature As Global.Enhancements.Basic.Expressions.FunctionSignature, ByVal _parametersValues As Object()) As Object
+        Public Overrides Function Solve(ByVal _signature As Global.Enhancements.Basic.Expressions.Functions.FunctionSignature, ByVal _parametersValues As Object()) As Object
             Dim _returnValue As Object = Nothing
             ' The overload is chosen by which stored signature is passed; any other leaves the
             ' result Nothing.

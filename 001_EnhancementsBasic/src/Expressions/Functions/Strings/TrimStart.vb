@@ -8,23 +8,23 @@ Namespace Expressions.Functions.Strings
     <Global.System.Serializable()>
     <Global.System.Diagnostics.DebuggerStepThrough()>
     Public NotInheritable Class TrimStart
-        Inherits Global.Enhancements.Basic.Expressions.Function
+        Inherits Global.Enhancements.Basic.Expressions.Functions.Function
 
-        Private Shared __Signatures As Global.Enhancements.Basic.Expressions.FunctionSignature() = Nothing
+        Private Shared __Signatures As Global.Enhancements.Basic.Expressions.Functions.FunctionSignature() = Nothing
 
         ''' <summary>
         ''' Value : String
         ''' </summary>
-        Private Shared __SignatureString As Global.Enhancements.Basic.Expressions.FunctionSignature = Nothing
+        Private Shared __SignatureString As Global.Enhancements.Basic.Expressions.Functions.FunctionSignature = Nothing
         ''' <summary>
         ''' Runs once per type; every instance shares the single signature that Solve compares with
         ''' Equals.
         ''' </summary>
         Shared Sub New()
-            Dim _signatures As New Global.System.Collections.Generic.List(Of Global.Enhancements.Basic.Expressions.FunctionSignature)()
-            Dim _signatureParameters As Global.Enhancements.Basic.Expressions.FunctionSignatureParameter()
-            _signatureParameters = {New Global.Enhancements.Basic.Expressions.FunctionSignatureParameter("Value", GetType(Global.Enhancements.Basic.Expressions.Values.[String]))}
-            __SignatureString = New Global.Enhancements.Basic.Expressions.FunctionSignature(_signatureParameters, New Global.Enhancements.Basic.Expressions.FunctionSignatureResult(GetType(Global.Enhancements.Basic.Expressions.Values.[String])))
+            Dim _signatures As New Global.System.Collections.Generic.List(Of Global.Enhancements.Basic.Expressions.Functions.FunctionSignature)()
+            Dim _signatureParameters As Global.Enhancements.Basic.Expressions.Functions.FunctionSignatureParameter()
+            _signatureParameters = {New Global.Enhancements.Basic.Expressions.Functions.FunctionSignatureParameter("Value", GetType(Global.Enhancements.Basic.Expressions.Values.[String]))}
+            __SignatureString = New Global.Enhancements.Basic.Expressions.Functions.FunctionSignature(_signatureParameters, New Global.Enhancements.Basic.Expressions.Functions.FunctionSignatureResult(GetType(Global.Enhancements.Basic.Expressions.Values.[String])))
             _signatures.Add(__SignatureString)
             __Signatures = _signatures.ToArray()
         End Sub
@@ -40,7 +40,7 @@ Namespace Expressions.Functions.Strings
         ''' Solves a given Signature with a Start Trimmed String.
         ''' </summary>
         ''' <returns>The resulting Value.</returns>
-        Public Overrides Function Solve(ByVal _signature As Global.Enhancements.Basic.Expressions.FunctionSignature, ByVal _parametersValues As Object()) As Object
+        Public Overrides Function Solve(ByVal _signature As Global.Enhancements.Basic.Expressions.Functions.FunctionSignature, ByVal _parametersValues As Object()) As Object
             Dim _returnValue As Object = Nothing
             ' Only this signature is handled; any other leaves the result Nothing.
             If _signature.Equals(__SignatureString) Then

@@ -9,22 +9,22 @@ Namespace Expressions.Functions.TypeInference
     <Global.System.Serializable()>
     <Global.System.Diagnostics.DebuggerStepThrough()>
     Public NotInheritable Class IsDateTime
-        Inherits Global.Enhancements.Basic.Expressions.Function
+        Inherits Global.Enhancements.Basic.Expressions.Functions.Function
 
-        Private Shared __Signatures As Global.Enhancements.Basic.Expressions.FunctionSignature() = Nothing
+        Private Shared __Signatures As Global.Enhancements.Basic.Expressions.Functions.FunctionSignature() = Nothing
 
         ''' <summary>
         ''' Value : Boolean
         ''' </summary>
-        Friend Shared ___SignatureString As Global.Enhancements.Basic.Expressions.FunctionSignature = Nothing
+        Friend Shared ___SignatureString As Global.Enhancements.Basic.Expressions.Functions.FunctionSignature = Nothing
         ''' <summary>
         ''' Built once per type before first use: one String parameter and a Boolean result.
         ''' </summary>
         Shared Sub New()
-            Dim _signatures As New Global.System.Collections.Generic.List(Of Global.Enhancements.Basic.Expressions.FunctionSignature)()
-            Dim _signatureParameters As Global.Enhancements.Basic.Expressions.FunctionSignatureParameter()
-            _signatureParameters = {New Global.Enhancements.Basic.Expressions.FunctionSignatureParameter("Value", GetType(Global.Enhancements.Basic.Expressions.Values.[String]))}
-            ___SignatureString = New Global.Enhancements.Basic.Expressions.FunctionSignature(_signatureParameters, New Global.Enhancements.Basic.Expressions.FunctionSignatureResult(GetType(Global.Enhancements.Basic.Expressions.Values.[Boolean])))
+            Dim _signatures As New Global.System.Collections.Generic.List(Of Global.Enhancements.Basic.Expressions.Functions.FunctionSignature)()
+            Dim _signatureParameters As Global.Enhancements.Basic.Expressions.Functions.FunctionSignatureParameter()
+            _signatureParameters = {New Global.Enhancements.Basic.Expressions.Functions.FunctionSignatureParameter("Value", GetType(Global.Enhancements.Basic.Expressions.Values.[String]))}
+            ___SignatureString = New Global.Enhancements.Basic.Expressions.Functions.FunctionSignature(_signatureParameters, New Global.Enhancements.Basic.Expressions.Functions.FunctionSignatureResult(GetType(Global.Enhancements.Basic.Expressions.Values.[Boolean])))
             _signatures.Add(___SignatureString)
             __Signatures = _signatures.ToArray()
         End Sub
@@ -40,7 +40,7 @@ Namespace Expressions.Functions.TypeInference
         ''' Solves a given Signature with a Try Parsing of a Value of DateTime Type.
         ''' </summary>
         ''' <returns>The resulting Value.</returns>
-        Public Overrides Function Solve(ByVal _signature As Global.Enhancements.Basic.Expressions.FunctionSignature, ByVal _parametersValues As Object()) As Object
+        Public Overrides Function Solve(ByVal _signature As Global.Enhancements.Basic.Expressions.Functions.FunctionSignature, ByVal _parametersValues As Object()) As Object
             Dim _returnValue As Object = Nothing
             ' ___SignatureString is Friend, so other code in this assembly can name this
             ' signature. Any other signature leaves the result Nothing.
