@@ -8,6 +8,7 @@ Partial Public Class WindowVariablesTypesRequest
 
   Private __Data As CompilerExpressionVariablesTypesRequestEventArgs = Nothing
   Private __TypesBoxes As New List(Of ComboBox)
+  Private __ClosesOnEnterRelease As Boolean = False
 
   ''' <summary>
   ''' Shows the dialog modally and writes the picked types back to the request. A cancelled dialog
@@ -41,7 +42,13 @@ Partial Public Class WindowVariablesTypesRequest
     For _index = 0 To Me.__Data.Variables.Length - 1
       Me.__Data.Variables(_index).Type = CType(Me.__TypesBoxes(_index).SelectedItem, Type)
     Next
-    DialogResult = True
+    ' OK pressed by Enter closes on the key's release, which so stays in this dialog and never reaches the main window.
+    Me.__ClosesOnEnterRelease = Input.Keyboard.IsKeyDown(Input.Key.Enter)
+    If Not Me.__ClosesOnEnterRelease Then DialogResult = True
+  End Sub
+
+  Private Sub __Window_PreviewKeyUp(_sender As Object, _arguments As Input.KeyEventArgs) Handles Me.PreviewKeyUp
+    If _arguments.Key = Input.Key.Enter AndAlso Me.__ClosesOnEnterRelease Then DialogResult = True
   End Sub
 
 End Class

@@ -5,6 +5,7 @@
 Partial Public Class WindowVariablesValuesRequest
 
   Private __ValuesBoxes As New List(Of TextBox)
+  Private __ClosesOnEnterRelease As Boolean = False
 
   ''' <summary>
   ''' Shows the dialog modally and sets each variable's value. A cancelled dialog or a text that
@@ -54,7 +55,13 @@ Partial Public Class WindowVariablesValuesRequest
   End Function
 
   Private Sub __OkButton_Click(_sender As Object, _data As RoutedEventArgs) Handles __OkButton.Click
-    DialogResult = True
+    ' OK pressed by Enter closes on the key's release, which so stays in this dialog and never reaches the main window.
+    Me.__ClosesOnEnterRelease = Input.Keyboard.IsKeyDown(Input.Key.Enter)
+    If Not Me.__ClosesOnEnterRelease Then DialogResult = True
+  End Sub
+
+  Private Sub __Window_PreviewKeyUp(_sender As Object, _arguments As Input.KeyEventArgs) Handles Me.PreviewKeyUp
+    If _arguments.Key = Input.Key.Enter AndAlso Me.__ClosesOnEnterRelease Then DialogResult = True
   End Sub
 
 End Class
