@@ -24,15 +24,15 @@ Namespace Logging
 		Executing
 
 		'4
-		''' <summary>The procesure is being entered, before its arguments are checked.</summary>
+		''' <summary>The procedure is being entered, before its arguments are checked.</summary>
 		Enter
 
 		'5
-		''' <summary>The arguments were checked and the body of the procesure is about to run.</summary>
+		''' <summary>The arguments were checked and the body of the procedure is about to run.</summary>
 		BeforeBody
 
 		'6
-		''' <summary>The procesure is being exited.</summary>
+		''' <summary>The procedure is being exited.</summary>
 		[Exit]
 
 		'7

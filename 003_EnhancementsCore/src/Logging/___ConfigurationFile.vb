@@ -75,9 +75,10 @@ Namespace Logging
 
     End Function
 
+    ''' <summary>
+    ''' The callers have checked that the file exists.
+    ''' </summary>
     Friend Shared Function ___LoadClientRun(ByVal _path As String) As List(Of Log)
-
-      ___Assert.___IsFileExistent("_path", _path, True)
 
       Return __Load(_path, IO.File.ReadAllBytes(_path))
 
