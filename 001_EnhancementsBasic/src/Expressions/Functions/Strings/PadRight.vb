@@ -62,7 +62,7 @@ Namespace Expressions.Functions.Strings
             IsInRange(_valuetoinsertCasted.Length, "_valuetoinsertCasted.Length", 1, 1, True)
             ' Example: Value "7", ValueToInsert "0", TotalWidth 3 gives "700". A width at or below
             ' the current length returns Value unchanged.
-            Dim _result As String = _valueCasted.PadRight(CInt(_totalwidthCasted), _valuetoinsertCasted(0))
+            Dim _result As String = _valueCasted.PadRight(CInt(Global.System.Math.Max(_totalwidthCasted, 0L)), _valuetoinsertCasted(0))
             Return _result
         End Function
 
