@@ -80,7 +80,7 @@ Namespace Expressions.Values
 			Dim _match As System.Text.RegularExpressions.Regex
 			Dim _returnValue As DateTime = Nothing
 
-			_match = New System.Text.RegularExpressions.Regex(RepresentationsRegularExpressions(2))
+			_match = New System.Text.RegularExpressions.Regex(RepresentationsRegularExpressions(2), System.Text.RegularExpressions.RegexOptions.ECMAScript)
 
 			' Inclusive slice up to the first closing hash. In "x = #2020-1-2# + 1" with start 4,
 			' the hash at 13 gives a length of 13 - 4 + 1 = 10.
@@ -137,7 +137,7 @@ Namespace Expressions.Values
 			Dim _match As System.Text.RegularExpressions.Regex
 			Dim _returnValue As DateTime = Nothing
 
-			_match = New System.Text.RegularExpressions.Regex(RepresentationsRegularExpressions(1))
+			_match = New System.Text.RegularExpressions.Regex(RepresentationsRegularExpressions(1), System.Text.RegularExpressions.RegexOptions.ECMAScript)
 
 			_source = _expression.Substring(_expressionBeginIndex, ___Texts.IndexOf(_expression, "#", _expressionBeginIndex + "#".Length) - _expressionBeginIndex + 1)
 
@@ -180,7 +180,7 @@ Namespace Expressions.Values
 			Dim _match As System.Text.RegularExpressions.Regex
 			Dim _returnValue As DateTime = Nothing
 
-			_match = New System.Text.RegularExpressions.Regex(RepresentationsRegularExpressions(0))
+			_match = New System.Text.RegularExpressions.Regex(RepresentationsRegularExpressions(0), System.Text.RegularExpressions.RegexOptions.ECMAScript)
 
 			_source = _expression.Substring(_expressionBeginIndex, ___Texts.IndexOf(_expression, "#", _expressionBeginIndex + "#".Length) - _expressionBeginIndex + 1)
 
