@@ -191,8 +191,15 @@ Namespace Expressions.Values
 							_counter2 += _token_Integer.ExpressionPart.Length - 1 : _return_value += 1
 						Else
 							' A character that starts no literal is passed on one at a time to
-							' ___AppendNewToEndOrReplaceLastWithNew.
+							' ___AppendNewToEndOrReplaceLastWithNew. A digit run that forms no
+							' literal is passed on whole, so no tail of it is read as one.
 							Undetermined.___AppendNewToEndOrReplaceLastWithNew(_tokens_new, _token_undetermined.Expression, _token_undetermined.ExpressionBeginIndex + _counter2, _token_undetermined.ExpressionBeginIndex + _counter2)
+							Do While _counter2 < _token_undetermined.ExpressionPart.Length - 1 AndAlso _
+								Char.IsDigit(_token_undetermined.Expression.Chars(_token_undetermined.ExpressionBeginIndex + _counter2)) AndAlso _
+								Char.IsDigit(_token_undetermined.Expression.Chars(_token_undetermined.ExpressionBeginIndex + _counter2 + 1))
+								_counter2 += 1
+								Undetermined.___AppendNewToEndOrReplaceLastWithNew(_tokens_new, _token_undetermined.Expression, _token_undetermined.ExpressionBeginIndex + _counter2, _token_undetermined.ExpressionBeginIndex + _counter2)
+							Loop
 						End If
 					Next
 				Else
