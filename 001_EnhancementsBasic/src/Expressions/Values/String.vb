@@ -250,7 +250,7 @@ Namespace Expressions.Values
         End Function
 
         ''' <summary>
-        ''' The inverse of __Parse. A backslash is doubled, and codes 0 to 31 and 127 become a
+        ''' The inverse of __Parse. A backslash is doubled, and codes 0 to 31, 127 and the delimiter become a
         ''' backslash followed by three zero-padded digits, for example Chr(9) becomes \009. Every
         ''' other character is copied unchanged.
         ''' </summary>
@@ -264,7 +264,8 @@ Namespace Expressions.Values
                     ' moves on.
                     _counter += (CharacterSpecifierRepresentation.Length - 1)
                 ElseIf Assert.IsInRange(Asc(_value.Chars(_counter)), "Vbn.Asc(_value.Chars(_counter))", 0, 31, False) _
-                    OrElse Assert.IsInRange(Asc(_value.Chars(_counter)), "Vbn.Asc(_value.Chars(_counter))", 127, 127, False) Then
+                    OrElse Assert.IsInRange(Asc(_value.Chars(_counter)), "Vbn.Asc(_value.Chars(_counter))", 127, 127, False) _
+                    OrElse ___Texts.StartsWith(_value.Substring(_counter), DelimiterRepresentation) Then
                     _returnStringBuilder.Append(CharacterSpecifierRepresentation)
                     ' Invariant culture and padding to three digits produce exactly the escape
                     ' form that __Parse accepts.
