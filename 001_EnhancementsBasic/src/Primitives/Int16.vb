@@ -41,6 +41,7 @@ Public Module Int16
             Dim _result As System.Int16 = 0
             Try
                 _result = System.Convert.ToInt16(_value, 16)
+                If (_result < 0) Then IsInRangeNotException.___Throw("Sys.Convert.ToInt16(_value, 16)", _result, 0, Short.MaxValue)
             Catch ex As System.OverflowException
                 ' Text wider than 16 bits raises an OverflowException. It is reported through
                 ' IsInRangeNotException with bounds 0 and Short.MaxValue.
