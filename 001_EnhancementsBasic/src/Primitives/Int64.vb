@@ -53,6 +53,7 @@ Namespace Primitives
 				' Convert.ToInt64 throws OverflowException when the digits do not fit in 64 bits.
 				' That exception is reported below as a range failure instead.
 				_result = Convert.ToInt64(_value, 16)
+				If _result < 0 Then Throw New System.OverflowException()
 
 			Catch _ex As System.OverflowException
 
