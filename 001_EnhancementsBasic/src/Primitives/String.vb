@@ -24,9 +24,9 @@ Public Module [String]
         If _returnValueString <> String.Empty Then
             'Repetient until the end of string
             Do
-                ' IndexOf with a string argument compares using the current culture, not
-                ' ordinally.
-                Dim _index As Integer = _returnValueString.IndexOf(_separator)
+                ' IndexOf compares ordinally, so each match has exactly the separator's
+                ' length.
+                Dim _index As Integer = _returnValueString.IndexOf(_separator, StringComparison.Ordinal)
                 If _index <> -1 Then
                     _returnValue.Add(_returnValueString.Substring(0, _index))
                     ' Each pass removes at least the separator, which is never empty, so the loop
@@ -70,7 +70,7 @@ Public Module [String]
         Dim _startIndex As Integer = 0
         Do
             'Find an occurrence
-            Dim _index As Integer = _value.IndexOf(_valueToSearch, _startIndex)
+            Dim _index As Integer = _value.IndexOf(_valueToSearch, _startIndex, StringComparison.Ordinal)
             If _index <> -1 Then
                 _returnValue.Add(New Occurrence( _
                     _index, _index + _valueToSearch.Length - 1))
@@ -257,9 +257,8 @@ Public Module [String]
             Else
                 _returnValueString = _returnValueString.Remove( _
                          0, _groupPrefix.Length)
-                ' The suffix is found with IndexOf, which is case-sensitive and culture-based,
-                ' unlike the prefix test.
-                Dim _index As Integer = _returnValueString.IndexOf(_groupSuffix)
+                ' The suffix is found ordinally and case-sensitively, unlike the prefix test.
+                Dim _index As Integer = _returnValueString.IndexOf(_groupSuffix, StringComparison.Ordinal)
                 If _index = -1 Then
                     StringInvalidException.___Throw("_value", _value)
                 Else
