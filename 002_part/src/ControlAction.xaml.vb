@@ -227,7 +227,7 @@ Partial Public Class ControlAction
 
       'display solution result
       __CurrentExpressionResultValueArea.Visibility = Visibility.Visible
-      __CurrentExpressionResultValueLabel.Content = solutionResultValue.ToString
+      __CurrentExpressionResultValueLabel.Content = If(solutionResultValue Is Nothing, "#null#", solutionResultValue.ToString)
       ' Timing is shown only on the success path.
       Dim executionTime As System.Nullable(Of System.TimeSpan) = __DetermineExecutionTime()
       If executionTime.HasValue AndAlso executionTime.HasValue Then
