@@ -17,6 +17,7 @@ Public NotInheritable Class UsedExpressionCollection
     ''' documents folder.
     ''' </summary>
     Private Shared __List As List(Of UsedExpression) = New List(Of UsedExpression)
+    Private Shared __LoadFailed As Boolean = False
 
     '-----------------------------------------------------------
     ' Variables for tasks : Initialize.
@@ -151,12 +152,15 @@ Public NotInheritable Class UsedExpressionCollection
 
         Catch
 
+            If File.Exists(UsedExpressionCollection.__FilePath) Then UsedExpressionCollection.__LoadFailed = True
+
         End Try
 
     End Function
 
     ''' <summary>
-    ''' Rewrites the whole file from the list on every call. Save errors are ignored, so the
+    ''' Rewrites the whole file from the list on every call, unless an existing file could not
+    ''' be loaded, in which case the file is left as it is. Save errors are ignored, so the
     ''' in-memory list can differ from the file.
     ''' </summary>
     Public Shared Sub SaveToFile()
@@ -170,6 +174,7 @@ Public NotInheritable Class UsedExpressionCollection
         '-----------------------------------------------------------
         ' Initialization.
         '-----------------------------------------------------------
+        If UsedExpressionCollection.__LoadFailed Then Return
         _xDocument = New XDocument
         _xExpressions = New XElement(XName.Get("Expressions"))
 
