@@ -61,6 +61,7 @@ Namespace Logging
         ''' The new collection is loaded before the old logs are disposed, so a load that throws
         ''' leaves the current logs in place and undisposed.
         ''' </summary>
+        <MethodImpl(MethodImplOptions.Synchronized)>
         Public Shared Sub Load(ByVal _path As String)
 
             ' Assert
@@ -91,6 +92,7 @@ Namespace Logging
         ''' The flag is set before any loading, so a second call is rejected even if this one throws
         ''' partway. After Dispose, this call is rejected too, so the registry cannot be restarted.
         ''' </summary>
+        <MethodImpl(MethodImplOptions.Synchronized)>
         Public Shared Sub Initialize()
 
             ' Assert
@@ -145,6 +147,7 @@ Namespace Logging
         ''' Runs once and only after Initialize. Logs are disposed before the list is cleared,
         ''' because clearing first would leave no references to dispose.
         ''' </summary>
+        <MethodImpl(MethodImplOptions.Synchronized)>
         Public Shared Sub Dispose()
 
             ' Assert
@@ -172,6 +175,7 @@ Namespace Logging
         ''' Rejects Nothing and duplicates, as judged by List.Contains. Without this check a log
         ''' could receive every record twice.
         ''' </summary>
+        <MethodImpl(MethodImplOptions.Synchronized)>
         Public Shared Sub Add(ByVal _log As Log)
 
             ' Assert
@@ -188,6 +192,7 @@ Namespace Logging
         ''' <summary>
         ''' The removed logs are not disposed here. Whoever holds them keeps ownership.
         ''' </summary>
+        <MethodImpl(MethodImplOptions.Synchronized)>
         Public Shared Sub Clear()
 
             ' Assert
@@ -202,6 +207,7 @@ Namespace Logging
         ''' <summary>
         ''' The log must be present. As with Clear, it is removed without being disposed.
         ''' </summary>
+        <MethodImpl(MethodImplOptions.Synchronized)>
         Public Shared Sub Remove(ByVal _log As Log)
 
             ' Assert
@@ -218,6 +224,7 @@ Namespace Logging
         ''' The count check makes an empty list fail before the index check. Valid indexes run from
         ''' 0 to Count - 1; with 3 logs that is 0..2.
         ''' </summary>
+        <MethodImpl(MethodImplOptions.Synchronized)>
         Public Shared Sub RemoveAt(ByVal _index As Integer)
 
             ' Assert
