@@ -205,10 +205,9 @@ Namespace Logging
       ' The string builder is just a modest impediment by the calling methods, not a requisite. Converting it to string kills the modest impediment.
       Dim _returnValue As String = New StringBuilder(_value).ToString
 
-      ' String.Replace is ordinal and case-sensitive here, unlike ___Parse and the builders below,
-      ' so "|guid|" survives this removal.
-      _returnValue = _returnValue.Replace(Guid.Value, String.Empty)
-      _returnValue = _returnValue.Replace(Creation.Value, String.Empty)
+      ' The removal ignores case, like ___Parse and the builders below, so "|guid|" is removed too.
+      _returnValue = _returnValue.Replace(Guid.Value, String.Empty, StringComparison.OrdinalIgnoreCase)
+      _returnValue = _returnValue.Replace(Creation.Value, String.Empty, StringComparison.OrdinalIgnoreCase)
 
       Return _returnValue
 
@@ -237,7 +236,8 @@ Namespace Logging
       ___Assert.___IsNullNot("_value", _value, True)
 
       ' Walks the value from the left. Each token becomes its pattern and every other character
-      ' becomes a one-character class, so "a|Guid|" gives "[a]{1}" followed by the Guid pattern.
+      ' becomes a one-character class written as a \u escape, so "a|Guid|" gives "[\u0061]{1}"
+      ' followed by the Guid pattern.
       ' Token matching ignores case, and the result has no anchors.
       Dim _returnValue As StringBuilder = New StringBuilder(String.Empty)
       Dim _value_ As StringBuilder = New StringBuilder(_value)
@@ -269,7 +269,7 @@ Namespace Logging
 
         ' Otherwise, do the rest.
 
-        _returnValue.Append("[" & _value_(0) & "]{1}")
+        _returnValue.Append("[\u" & AscW(_value_(0)).ToString("X4", CultureInfo.InvariantCulture) & "]{1}")
         _value_.Remove(0, 1)
         Continue While
 
