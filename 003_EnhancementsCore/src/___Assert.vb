@@ -643,10 +643,10 @@ Friend NotInheritable Class ___Assert
 #End Region
 #Region ">IsXmlSchemaValid"
   ''' <summary>
-  ''' This error flag is shared by every call of ___IsXmlSchemaValid, and each call resets it
-  ''' before reading.
+  ''' This error flag is kept per thread and shared by every call of ___IsXmlSchemaValid on that
+  ''' thread, and each call resets it before reading.
   ''' </summary>
-  Private Shared __IsXmlSchemaValidEventErrorOccurred As Boolean = False
+  <ThreadStatic()> Private Shared __IsXmlSchemaValidEventErrorOccurred As Boolean = False
   Private Shared Sub __IsXmlSchemaValidEvent(ByVal _object As Object, ByVal _arguments As ValidationEventArgs)
     ' Warnings are ignored; only errors make the schema invalid.
     If _arguments.Severity = XmlSeverityType.Error Then
@@ -681,7 +681,7 @@ Friend NotInheritable Class ___Assert
   ''' The negative check keeps its own flag and handler, so it never sees the positive check's
   ''' state.
   ''' </summary>
-  Private Shared __IsXmlSchemaValidNotEventErrorOccurred As Boolean = False
+  <ThreadStatic()> Private Shared __IsXmlSchemaValidNotEventErrorOccurred As Boolean = False
   Private Shared Sub __IsXmlSchemaValidNotEvent(ByVal _object As Object, ByVal _arguments As ValidationEventArgs)
     If _arguments.Severity = XmlSeverityType.Error Then
       __IsXmlSchemaValidNotEventErrorOccurred = True
@@ -710,7 +710,7 @@ Friend NotInheritable Class ___Assert
   End Function
 #End Region
 #Region ">IsXmlValid"
-  Private Shared __IsXmlValidEventErrorOccurred As Boolean = False
+  <ThreadStatic()> Private Shared __IsXmlValidEventErrorOccurred As Boolean = False
   Private Shared Sub __IsXmlValidEvent(ByVal _object As Object, ByVal _arguments As ValidationEventArgs)
     If _arguments.Severity = XmlSeverityType.Error Then
       __IsXmlValidEventErrorOccurred = True
@@ -751,7 +751,7 @@ Friend NotInheritable Class ___Assert
     Return _return
   End Function
 
-  Private Shared __IsXmlValidNotEventErrorOccurred As Boolean = False
+  <ThreadStatic()> Private Shared __IsXmlValidNotEventErrorOccurred As Boolean = False
   Private Shared Sub __IsXmlValidNotEvent(ByVal _object As Object, ByVal _arguments As ValidationEventArgs)
     If _arguments.Severity = XmlSeverityType.Error Then
       __IsXmlValidNotEventErrorOccurred = True
