@@ -63,6 +63,7 @@ Namespace Basic
         <InlineData("IndexOf(""aeiou"",""a"")", "Int64:0")>
         <InlineData("Substring(""abcdef"",1,3)", "String:bcd")>
         <InlineData("PadLeft(""7"",""0"",3)", "String:007")>
+        <InlineData("PadLeft(""7"",""0"",-1)", "String:7")>
         <InlineData("DateTimeAdd(#2009-12-15 10:48:59#,30,""d"")", "DateTime:2010-01-14 10:48:59")>
         <InlineData("Year(#2009-12-15 10:48:59#)", "Int64:2009")>
         <InlineData("ToInteger(12.7D)", "Int64:12")>
@@ -114,6 +115,7 @@ Namespace Basic
         <InlineData("ToInteger(12.7D) + 1", "Add(ToInteger(12.7D),1)")>
         <InlineData("Year(#2009-12-15#)", "Year(#2009-12-15 00:00:00.000#)")>
         <InlineData("Length(""a\\b"")", "Length(""a\\b"")")>
+        <InlineData("Length(""a\034b"")", "Length(""a\034b"")")>
         Public Sub RepresentationNamesTheCallsAndCompilesBack(text As String, expected As String)
             Dim compiler = NewCompiler()
             Dim expression = compiler.Compile(text)
@@ -165,6 +167,7 @@ Namespace Basic
         <InlineData("""a\x""", GetType(CompilerExpressionStringsAreValidNotException))>
         <InlineData("#2009", GetType(CompilerExpressionDateTimesDelimitersCountIsValidNotException))>
         <InlineData("#2009-13-45#", GetType(CompilerExpressionDateTimesAreValidNotException))>
+        <InlineData("#٢٠٠٩-12-15#", GetType(CompilerExpressionDateTimesAreValidNotException))>
         <InlineData("(1+2", GetType(CompilerExpressionLevelsDelimitersCountAreEqualNotException))>
         <InlineData(")1(", GetType(CompilerExpressionLevelsDelimitersAreValidNotException))>
         <InlineData("()", GetType(CompilerExpressionLevelWhenEmptyMustBePrecededByFunctionNameException))>

@@ -27,13 +27,16 @@ Namespace Basic
             Assert.Equal(New Long() {1, 1099511627775L}, P.Int64Array.FromHexadecimalString("1::FFFFFFFFFF", "::"))
             Assert.Empty(P.Int64Array.FromHexadecimalString("", ":"))
 
-            ' Rejected: a negative value, a bad digit, text wider than the type, an empty piece and
-            ' an empty separator.
+            ' Rejected: a negative value, a bad digit, text wider than the type or with its sign bit
+            ' set, an empty piece and an empty separator.
             Assert.Throws(Of B.IsInRangeNotException)(Function() P.Int64.ToHexadecimalString(-1))
             Assert.Throws(Of B.IsInRangeNotException)(Function() P.Int32Array.ToHexadecimalString(New Integer() {1, -1}, ","))
             Assert.Throws(Of B.IsInRegularExpressionNotException)(Function() P.Int16.FromHexadecimalString("0x1"))
             Assert.Throws(Of B.IsInRangeNotException)(Function() P.Byte.FromHexadecimalString("100"))
             Assert.Throws(Of B.IsInRangeNotException)(Function() P.Int64.FromHexadecimalString("1FFFFFFFFFFFFFFFF"))
+            Assert.Throws(Of B.IsInRangeNotException)(Function() P.Int64.FromHexadecimalString("8000000000000000"))
+            Assert.Throws(Of B.IsInRangeNotException)(Function() P.Int32.FromHexadecimalString("FFFFFFFF"))
+            Assert.Throws(Of B.IsInRangeNotException)(Function() P.Int16.FromHexadecimalString("8000"))
             Assert.Throws(Of B.IsInRegularExpressionNotException)(Function() P.ByteArray.FromHexadecimalString("1--AB", "-"c))
             Assert.Throws(Of B.IsEmptyException)(Function() P.Int16Array.ToHexadecimalString(New Short() {1}, ""))
         End Sub
@@ -114,6 +117,9 @@ Namespace Basic
             Assert.Equal(New String() {"a", "", "b", ""}, P.String.Split("a,,b,", ","c))
             Assert.Equal(New String() {"a", "b"}, P.String.Split("a::b", "::"))
             Assert.Empty(P.String.Split("", ","))
+            ' A soft hyphen, which a culture comparison ignores, is searched for like any character.
+            Assert.Equal(New String() {"x", "y"}, P.String.Split("x" & ChrW(&HAD) & ",y", ChrW(&HAD) & ","))
+            Assert.Equal("x y", P.String.ReplaceOccurrences("x" & ChrW(&HAD) & ",y", ChrW(&HAD) & ",", " "))
             Dim found() As P.Occurrence = P.String.FindOccurrences("aaaa", "aa")
             Assert.Equal(New Integer() {0, 1, 2, 3}, found.SelectMany(Function(o) {o.BeginIndex, o.EndIndex}).ToArray())
             Assert.Equal("ba", P.String.RemoveOccurrences("banana", "an"))

@@ -267,6 +267,20 @@ Namespace Core
       Assert.IsType(_exception, Record.Exception(Function() New FileSystemWriterConfigurationMultipleFiles(_pattern, 0, _writes)))
     End Sub
 
+    ' Characters that mean something inside a regular expression's class, such as ^, match only
+    ' themselves when earlier files are deleted.
+    <Fact>
+    Public Sub DeleteOnStartupMatchesThePatternLiterally()
+      Dim _folder As String = Path.Combine(Path.GetTempPath(), "core-tests-" & Guid.NewGuid().ToString("N"))
+      Directory.CreateDirectory(_folder)
+      File.WriteAllText(Path.Combine(_folder, "run^.0123456789abcdef0123456789ABCDEF.log"), "earlier")
+      File.WriteAllText(Path.Combine(_folder, "runZ0123456789abcdef0123456789ABCDEF.log"), "kept")
+      Dim _writer As New FileSystemWriter(New FileSystemWriterConfigurationMultipleFiles("run^." & TokenGenerator.Guid.Value & ".log", Long.MaxValue, Long.MaxValue, _folder, True),
+                                          New SingleLineFormatter(New SingleLineFormatterConfiguration(Encoding.UTF8, ";"c)))
+      Assert.Equal({"runZ0123456789abcdef0123456789ABCDEF.log"}, Directory.GetFiles(_folder).Select(Function(_file) Path.GetFileName(_file)))
+      Directory.Delete(_folder, True)
+    End Sub
+
   End Class
 
 End Namespace
