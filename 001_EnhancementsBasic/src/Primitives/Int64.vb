@@ -80,7 +80,7 @@ Namespace Primitives
 
 			' The lower bound leaves out Long.MinValue, because Math.Abs throws OverflowException
 			' for it; its magnitude has no positive Long.
-			Assert.IsInRange(_value, "_value", (-9223372036854775807L), Long.MaxValue, True)
+			Assert.IsInRange(_value, "_value", (-Long.MaxValue), Long.MaxValue, True)
 
 			Dim _result As String = String.Empty
 			Dim _absoluteValueOfValue As Long = System.Math.Abs(_value)

@@ -230,7 +230,7 @@ Namespace Logging
             ' Assert
             ___Assert.___IsInitialized("Logs[type]", InitializeCalled, True)
             ___Assert.___IsDisposedNot("Logs[type]", DisposeCalled, True)
-            ___Assert.___IsInRange("__Collection.Count", __LogCollection.Count, 1L, 2147483647L, True)
+            ___Assert.___IsInRange("__Collection.Count", __LogCollection.Count, 1L, Integer.MaxValue, True)
             ___Assert.___IsInRange("_index", _index, 0L, __LogCollection.Count - 1, True)
 
             ' RemoveAt
@@ -248,7 +248,7 @@ Namespace Logging
                 ' Assert
                 ___Assert.___IsInitialized("Logs[type]", InitializeCalled, True)
                 ___Assert.___IsDisposedNot("Logs[type]", DisposeCalled, True)
-                ___Assert.___IsInRange("__Collection.Count", __LogCollection.Count, 1L, 2147483647L, True)
+                ___Assert.___IsInRange("__Collection.Count", __LogCollection.Count, 1L, Integer.MaxValue, True)
                 ___Assert.___IsInRange("_index", _index, 0L, __LogCollection.Count - 1, True)
 
                 ' Return
