@@ -41,10 +41,11 @@ Public Module Int16
             Dim _result As System.Int16 = 0
             Try
                 _result = System.Convert.ToInt16(_value, 16)
-                If (_result < 0) Then IsInRangeNotException.___Throw("Sys.Convert.ToInt16(_value, 16)", _result, 0, Short.MaxValue)
+                If (_result < 0) Then Throw New System.OverflowException()
             Catch ex As System.OverflowException
-                ' Text wider than 16 bits raises an OverflowException. It is reported through
-                ' IsInRangeNotException with bounds 0 and Short.MaxValue.
+                ' Text wider than 16 bits raises an OverflowException, and so does text with the
+                ' sign bit set. It is reported through IsInRangeNotException with bounds 0 and
+                ' Short.MaxValue.
                 IsInRangeNotException.___Throw("Sys.Convert.ToInt16(_value, 16)", 0, 0, Short.MaxValue)
             End Try
 

@@ -50,9 +50,7 @@ Namespace Primitives
 
             Try
                 _newValue = Sys.Convert.ToInt32(_value, 16)
-                If _newValue < 0 Then
-                    IsInRangeNotException.___Throw("Sys.Convert.ToInt32(_value, 16)", _newValue, 0, Integer.MaxValue)
-                End If
+                If _newValue < 0 Then Throw New OverflowException()
             Catch _exOverflow As OverflowException
                 IsInRangeNotException.___Throw("Sys.Convert.ToInt32(_value, 16)", 0, 0, Integer.MaxValue)
             End Try

@@ -50,8 +50,9 @@ Namespace Primitives
 
 			Try
 
-				' Convert.ToInt64 throws OverflowException when the digits do not fit in 64 bits.
-				' That exception is reported below as a range failure instead.
+				' Convert.ToInt64 throws OverflowException when the digits do not fit in 64 bits, and
+				' a value with the sign bit set is thrown the same way. That exception is reported
+				' below as a range failure instead.
 				_result = Convert.ToInt64(_value, 16)
 				If _result < 0 Then Throw New System.OverflowException()
 
